@@ -1,0 +1,32 @@
+Namespace Demo
+''' <summary>
+''' Host page only; the callback behaviour lives in the embedded user control, so load needs no code
+''' here.
+''' </summary>
+Public Class UserControls
+    Inherits System.Web.UI.Page
+
+#Region " Web Form Designer Generated Code "
+
+    'This call is required by the Web Form Designer.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+
+    End Sub
+
+    Private Sub Page_Init(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Init
+        'CODEGEN: This method call is required by the Web Form Designer
+        'Do not modify it using the code editor.
+        InitializeComponent()
+    End Sub
+
+#End Region
+
+    Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+
+    End Sub
+
+    Protected WithEvents Label2 As System.Web.UI.WebControls.Label
+    Protected WithEvents Label1 As System.Web.UI.WebControls.Label
+
+End Class
+End Namespace
