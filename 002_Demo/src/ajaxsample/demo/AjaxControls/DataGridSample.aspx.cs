@@ -290,6 +290,7 @@ namespace ajaxsample.demo.AjaxControls
 							{
 								this.lblNotes2.ForeColor = System.Drawing.Color.Red;
 								lblNotes2.Text ="UnitPrice should be greater than 0";
+								iserror = true;
 							}
 
 						}

@@ -1,0 +1,17 @@
+<%@ Page AutoEventWireup="false" Inherits="Demo.CheckBoxListSample" %>
+<html>
+<head><title>Check box list sample</title></head>
+<body>
+<form id="Form1" runat="server">
+	<asp:CheckBoxList id="CheckBoxList1" runat="server">
+		<asp:ListItem>Bold</asp:ListItem>
+		<asp:ListItem>Italic</asp:ListItem>
+		<asp:ListItem>Underline</asp:ListItem>
+		<asp:ListItem>Strikeout</asp:ListItem>
+	</asp:CheckBoxList>
+	<solroRio:CallbackPanel id="CallbackPanel1" runat="server">
+		<asp:Label id="lblStatus" runat="server">The quick brown fox jumps over the lazy dog.</asp:Label>
+	</solroRio:CallbackPanel>
+</form>
+</body>
+</html>
