@@ -53,6 +53,17 @@ public class PageTests
     }
 
     [Fact]
+    public async Task AutoCallbackTimerCarriesThePostbackArgumentEncoded()
+    {
+        var page = Open("SlidShow.aspx");
+        await page.Get();
+        await page.Post(("imgButtonStartPause.x", "1"), ("imgButtonStartPause.y", "1"));
+        string html = await page.Post(("acClientID", "CallbackPanel1"), ("acEventArgument", "a'b"), ("acIsPostBack", "true"));
+        Assert.Contains("window.setInterval(\"DoAjaxCallback('CallbackPanel1','a\\\\u0027b')\", 2000)", html);
+        Assert.Contains("images/benz/benz1.jpg", Tag(html, "Image1"));
+    }
+
+    [Fact]
     public async Task CheckBoxSampleReportsEachBoxState()
     {
         var page = Open("CheckBoxSample.aspx");
