@@ -43,7 +43,6 @@ AjaxCallback.prototype.FormFields = function (form) {
 
 // Disables or enables each control of the disabled list, with the form fields inside it.
 AjaxCallback.prototype.SetDisabled = function (disabled) {
-	if (this.disabledList == "") return;
 	var ids = this.disabledList.split(",");
 	for (var i = 0; i < ids.length; i++) {
 		var control = document.getElementById(ids[i].replace(/^\s+|\s+$/g, ""));

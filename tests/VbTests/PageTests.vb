@@ -4,18 +4,6 @@ Public Class PageTests
         Return New PageSession("Demo/" & page)
     End Function
 
-    Private Shared Function Text(ByVal html As String, ByVal id As String) As String
-        Return PageSession.Text(html, id)
-    End Function
-
-    Private Shared Function Tag(ByVal html As String, ByVal id As String) As String
-        Return PageSession.Tag(html, id)
-    End Function
-
-    Private Shared Function GridButton(ByVal html As String, ByVal label As String, Optional ByVal index As Integer = 0) As String
-        Return PageSession.GridButton(html, label, index)
-    End Function
-
     <Fact>
     Public Async Function DefaultLinksToEveryPageThatOpens() As Task
         Dim html As String = Await Open("Default.aspx").Get()
