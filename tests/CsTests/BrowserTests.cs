@@ -113,10 +113,11 @@ public class BrowserTests : IClassFixture<Browser>
     }
 
     [Fact]
-    public void ClientAPIErrorAnswerReachesTheUserAsAnAlert()
+    public void AnErrorAnswerReachesTheUserAsAnAlert()
     {
-        Open("ClientAPI.aspx");
-        driver.FindElement(By.Id("sumButton")).Click();
+        // The grid's handler cannot read an argument that names no row and button.
+        Open("DataGridSample.aspx");
+        driver.ExecuteScript("DoAjaxCallback('CallbackPanel1', 'x');");
         var alert = new WebDriverWait(driver, TimeSpan.FromSeconds(15)).Until(d => { try { return d.SwitchTo().Alert(); } catch (NoAlertPresentException) { return null; } });
         Assert.NotEmpty(alert!.Text);
         alert.Accept();

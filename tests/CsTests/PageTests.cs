@@ -91,7 +91,7 @@ public class PageTests
         string html = await page.Get();
         Assert.Contains("DoAjaxCallback('CallbackPanel1'", html);
         Assert.Equal("Total (A+B) = 5", Text(await page.Callback("", ("textBox1", "2"), ("textBox2", "3")), "lblStatus"));
-        Assert.StartsWith("e", await page.Callback("", ("textBox1", "2"), ("textBox2", "")));
+        Assert.Equal("Input string was not in a correct format.", Text(await page.Callback("", ("textBox1", "2"), ("textBox2", "")), "lblStatus"));
     }
 
     [Fact]
@@ -237,6 +237,7 @@ public class PageTests
         Assert.EndsWith("<b>Total (A+B) = 5</b>", custom);
         Assert.DoesNotContain("lblStatus", custom);
         Assert.Equal("Total (A+B) = 5", Text(await page.Callback("sum", ("textBox1", "2"), ("textBox2", "3")), "lblStatus"));
+        Assert.Equal("Input string was not in a correct format.", Text(await page.Callback("sum", ("textBox1", "x"), ("textBox2", "3")), "lblStatus"));
     }
 
     [Fact]

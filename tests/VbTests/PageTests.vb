@@ -50,7 +50,7 @@ Public Class PageTests
         Dim page = Open("ClientAPI.aspx")
         Assert.Contains("DoAjaxCallback('CallbackPanel1'", Await page.Get())
         Assert.Equal("Total (A+B) = 5", Text(Await page.Callback("", ("textBox1", "2"), ("textBox2", "3")), "lblStatus"))
-        Assert.StartsWith("e", Await page.Callback("", ("textBox1", "2"), ("textBox2", "")))
+        Assert.Equal("Input string was not in a correct format.", Text(Await page.Callback("", ("textBox1", "2"), ("textBox2", "")), "lblStatus"))
     End Function
 
     <Fact>
@@ -184,6 +184,7 @@ Public Class PageTests
         Assert.EndsWith("<b>Total (A+B) = 5</b>", custom)
         Assert.DoesNotContain("lblStatus", custom)
         Assert.Equal("Total (A+B) = 5", Text(Await page.Callback("sum", ("textBox1", "2"), ("textBox2", "3")), "lblStatus"))
+        Assert.Equal("Input string was not in a correct format.", Text(Await page.Callback("sum", ("textBox1", "x"), ("textBox2", "3")), "lblStatus"))
     End Function
 
     <Fact>

@@ -38,12 +38,15 @@ Namespace Demo
 
       Private Sub CallbackPanel1_Request(ByVal sender As Object, ByVal e As solroRio.AjaxControls.RequestEventArgs) Handles CallbackPanel1.Request
           lblStatus.Text = "Total (A+B) = "
-          ' Empty or non-numeric text makes Integer.Parse throw; "2" and "3" give "Total (A+B) =
-          ' 5".
-          Dim number1 As Integer = Integer.Parse(textBox1.Text)
-          Dim number2 As Integer = Integer.Parse(textBox2.Text)
-          Dim total As Integer = number1 + number2
-          lblStatus.Text &= total.ToString
+          ' "2" and "3" give "Total (A+B) = 5"; empty or non-numeric text shows the error text instead.
+          Try
+              Dim number1 As Integer = Integer.Parse(textBox1.Text)
+              Dim number2 As Integer = Integer.Parse(textBox2.Text)
+              Dim total As Integer = number1 + number2
+              lblStatus.Text &= total.ToString
+          Catch ex As Exception
+              lblStatus.Text = ex.Message
+          End Try
       End Sub
 
   End Class

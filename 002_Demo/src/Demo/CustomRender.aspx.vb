@@ -46,14 +46,17 @@ Namespace Demo
 
       Private Sub CallbackPanel1_Request(ByVal sender As Object, ByVal e As solroRio.AjaxControls.RequestEventArgs) Handles CallbackPanel1.Request
           lblStatus.Text = "Total (A+B) = "
-          ' Integer.Parse throws on empty or non-numeric text, and by default the sum throws
-          ' OverflowException past Integer.MaxValue.
-          Dim number1 As Integer = Integer.Parse(textBox1.Text)
-          Dim number2 As Integer = Integer.Parse(textBox2.Text)
+          ' Empty or non-numeric text, or a sum past Integer.MaxValue, shows the error text instead.
+          Try
+              Dim number1 As Integer = Integer.Parse(textBox1.Text)
+              Dim number2 As Integer = Integer.Parse(textBox2.Text)
 
-          Dim total As Integer = number1 + number2
+              Dim total As Integer = number1 + number2
 
-          lblStatus.Text &= total.ToString
+              lblStatus.Text &= total.ToString
+          Catch ex As Exception
+              lblStatus.Text = ex.Message
+          End Try
 
           ' When checked, the reply carries the total in bold, e.g. "<b>Total (A+B) = 5</b>" for 2
           ' and 3.

@@ -125,12 +125,12 @@ Namespace Demo
                               'Proc Logic For HeaderItem	
                               If DataGrid1.AllowSorting = is_Add_SortFunc Then
                                   For Each c As DataGridColumn In DataGrid1.Columns
-                                      ' In the header, i counts only columns that have a sort
-                                      ' expression, and that count is the cell index used.
+                                      ' Only columns that have a sort expression get the callback,
+                                      ' but i advances for every column, so it matches the cell index.
                                       If Not c.SortExpression Is Nothing AndAlso c.SortExpression <> "" Then
                                           AddAttribute(i, item)
-                                          i += 1
                                       End If
+                                      i += 1
                                   Next
                               End If
                           Case ListItemType.Item, ListItemType.AlternatingItem, ListItemType.EditItem, ListItemType.SelectedItem, ListItemType.Footer

@@ -145,8 +145,8 @@ Public Class UserAccount
                                 For Each column As DataGridColumn In DataGrid1.Columns
                                     If column.SortExpression IsNot Nothing AndAlso column.SortExpression <> "" Then
                                         AddAttribute(cellIndex, row)
-                                        cellIndex += 1
                                     End If
+                                    cellIndex += 1
                                 Next
                             End If
                         Case ListItemType.Footer, ListItemType.Item, ListItemType.AlternatingItem, _

@@ -48,10 +48,17 @@ namespace ajaxsample.demo.AjaxControls
 			// This function is not really necessary in the sample because we're not using
 			// other Controls, only CallbackPanel
 			lblStatus.Text="Total (A+B) = ";
-			int A=int.Parse(textBox1.Text);
-			int B=int.Parse(textBox2.Text);
-			int total=A+B;
-			lblStatus.Text+=total.ToString();
+			try
+			{
+				int A=int.Parse(textBox1.Text);
+				int B=int.Parse(textBox2.Text);
+				int total=A+B;
+				lblStatus.Text+=total.ToString();
+			}
+			catch (Exception ex)
+			{
+				lblStatus.Text = ex.Message;
+			}
 	
 			
 			if(cbxCustomRender.Checked)
