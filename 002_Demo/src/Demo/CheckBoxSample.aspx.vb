@@ -40,17 +40,16 @@ Public Class CheckBoxSample
 
     Private Sub CallbackPanel1_Request(ByVal sender As System.Object, ByVal e As solroRio.AjaxControls.RequestEventArgs) Handles CallbackPanel1.Request
 
-        Dim State As Boolean = True
         ' Any other argument leaves lblStatus unchanged.
         Select Case e.Argument
             Case "CheckBox1"
-                If CheckBox1.Checked = State Then
+                If CheckBox1.Checked Then
                     lblStatus.Text = "VB.NET Checked"
                 Else
                     lblStatus.Text = "VB.NET UnChecked"
                 End If
             Case "CheckBox2"
-                If CheckBox2.Checked = State Then
+                If CheckBox2.Checked Then
                     lblStatus.Text = "C#.NET Checked"
                 Else
                     lblStatus.Text = "C#.NET UnChecked"

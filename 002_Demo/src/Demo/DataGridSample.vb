@@ -108,8 +108,6 @@ Namespace Demo
       End Sub
 
       Private Sub AddCallbackHandler()
-          ' Always True, so the checks below only test whether sorting or paging is turned on.
-          Dim is_Add_SortFunc As Boolean = True
           Dim Control As Control
           Dim item As DataGridItem
           For Each Control In DataGrid1.Controls
@@ -123,7 +121,7 @@ Namespace Demo
                       Select Case item.ItemType
                           Case ListItemType.Header
                               'Proc Logic For HeaderItem	
-                              If DataGrid1.AllowSorting = is_Add_SortFunc Then
+                              If DataGrid1.AllowSorting Then
                                   For Each c As DataGridColumn In DataGrid1.Columns
                                       ' Only columns that have a sort expression get the callback,
                                       ' but i advances for every column, so it matches the cell index.
@@ -151,7 +149,7 @@ Namespace Demo
                               Next
                           Case ListItemType.Pager
                               'Proc Logic For PagerItem
-                              If DataGrid1.AllowPaging = is_Add_SortFunc Then
+                              If DataGrid1.AllowPaging Then
                                   ' The pager row holds its page links in a single cell.
                                   AddAttribute(0, item)
                               End If

@@ -131,7 +131,6 @@ Public Class UserAccount
     End Sub
 
     Private Sub AddCallbackHandler()
-        Dim [addHandler] As Boolean = True
         For Each ctrl As Control In DataGrid1.Controls
             If TypeOf ctrl Is Table Then
                 Dim t As Table = CType(ctrl, Table)
@@ -141,7 +140,7 @@ Public Class UserAccount
                     Select Case row.ItemType
                         Case ListItemType.Header
                             ' Check this datagrid allow sorting
-                            If DataGrid1.AllowSorting = [addHandler] Then
+                            If DataGrid1.AllowSorting Then
                                 For Each column As DataGridColumn In DataGrid1.Columns
                                     If column.SortExpression IsNot Nothing AndAlso column.SortExpression <> "" Then
                                         AddAttribute(cellIndex, row)
@@ -164,7 +163,7 @@ Public Class UserAccount
 
                         Case ListItemType.Pager
                             ' Check this datagrid allow paging
-                            If DataGrid1.AllowPaging = [addHandler] Then
+                            If DataGrid1.AllowPaging Then
                                 AddAttribute(0, row)
                             End If
                     End Select
