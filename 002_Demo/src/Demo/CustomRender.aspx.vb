@@ -39,9 +39,9 @@ Namespace Demo
       End Sub
 
       Private Function GetCallbackMethod(ByVal callbackpanel As solroRio.AjaxControls.CallbackPanel, ByVal argument As String) As String
-          Dim QTarget As String = "'" & argument & "'"
+          Dim QArgument As String = "'" & argument & "'"
           Dim QPanel As String = "'" & callbackpanel.ClientID & "'"
-          Return "DoAjaxCallback(" + QPanel + ", " + QTarget + ");"
+          Return "DoAjaxCallback(" + QPanel + ", " + QArgument + ");"
       End Function
 
       Private Sub CallbackPanel1_Request(ByVal sender As Object, ByVal e As solroRio.AjaxControls.RequestEventArgs) Handles CallbackPanel1.Request

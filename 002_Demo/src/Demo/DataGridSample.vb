@@ -177,9 +177,9 @@ Namespace Demo
       Private Function GetCallbackMethod(ByVal callbackpanel As solroRio.AjaxControls.CallbackPanel, ByVal argument As String) As String
           ' Neither value is escaped, so both must be free of single quotes and backslashes for
           ' the script to stay valid.
-          Dim QTarget As String = "'" & argument & "'"
+          Dim QArgument As String = "'" & argument & "'"
           Dim QPanel As String = "'" & callbackpanel.ClientID & "'"
-          Return "DoAjaxCallback(" + QPanel + ", " + QTarget + ");"
+          Return "DoAjaxCallback(" + QPanel + ", " + QArgument + ");"
       End Function
 
       Private Sub CallbackPanel1_Request(ByVal sender As Object, ByVal e As solroRio.AjaxControls.RequestEventArgs) Handles CallbackPanel1.Request
